@@ -1,0 +1,26 @@
+Public Class ReadyControl
+
+#Region "Constructor"
+
+    Public Sub New()
+        InitializeComponent()
+        AddHandler nextButton.Click, AddressOf nextButton_Click
+        AddHandler previousButton.Click, AddressOf previousButton_Click
+        AddHandler closeButton.Click, AddressOf closeButton_Click
+    End Sub
+
+#End Region
+
+#Region "Public Method"
+
+    ''' <summary>
+    ''' Rewrites the whole label, replacing the designer's @@@ placeholder with name inside the
+    ''' brackets.
+    ''' </summary>
+    Public Sub PresetText(ByVal name As String)
+        readyLabel.Text = String.Format("「{0}」の準備が整いました。" + vbCrLf + "「開始」ボタンをクリックすると処理を開始します。", name)
+    End Sub
+
+#End Region
+
+End Class
