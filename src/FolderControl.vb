@@ -60,7 +60,7 @@ Partial Public Class FolderControl
                     .SelectedPath = _path
 
                     'ダイアログを表示する
-                    If .ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+                    If .ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
                         ' Leaving here still runs Finally, so browse is enabled again.
                         Exit Sub
                     End If
@@ -137,6 +137,18 @@ Partial Public Class FolderControl
             browseButton.Enabled = True
         End Try
 
+    End Sub
+
+    Private Sub nextButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        DirectCast(ParentForm, MainWizardForm).NextPage(Me)
+    End Sub
+
+    Private Sub previousButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        DirectCast(ParentForm, MainWizardForm).PreviousPage(Me)
+    End Sub
+
+    Private Sub closeButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        ParentForm.Close()
     End Sub
 
 End Class

@@ -86,7 +86,7 @@ Public Class MainCmdForm
         RL3.Utilities.Logger.DebugOut("[MainForm][MainForm_Load]")
 
         Try
-            SharedParameter.ApplicationPath = Utilities.AddBackslashEndsWith(Application.StartupPath)
+            SharedParameter.ApplicationPath = Utilities.AddBackslashEndsWith(Application.StartupPath, "\")
             '接続文字列ヘルパを設定.
             If _connStringBuilder Is Nothing Then
                 ' The helper is Shared and created once. Its database and password are reassigned
@@ -189,7 +189,7 @@ Public Class MainCmdForm
                     Else
                         ' Both this path and ApplicationPath pass through AddBackslashEndsWith, so
                         ' the case-insensitive comparison below sees them in the same form.
-                        initialDir = Utilities.AddBackslashEndsWith(.SelectedPath)
+                        initialDir = Utilities.AddBackslashEndsWith(.SelectedPath, "\")
                     End If
                 End With
 

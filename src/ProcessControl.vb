@@ -11,4 +11,8 @@ Partial Public Class ProcessControl
                                 & "「終了」ボタンをクリックしてこのツールを終了させてください。", name)
     End Sub
 
+    Private Sub closeButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        ParentForm.Close()
+    End Sub
+
 End Class

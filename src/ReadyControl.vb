@@ -23,4 +23,20 @@ Public Class ReadyControl
 
 #End Region
 
+#Region "Event Handlers"
+
+    Private Sub nextButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        DirectCast(ParentForm, MainWizardForm).NextPage(Me)
+    End Sub
+
+    Private Sub previousButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        DirectCast(ParentForm, MainWizardForm).PreviousPage(Me)
+    End Sub
+
+    Private Sub closeButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        ParentForm.Close()
+    End Sub
+
+#End Region
+
 End Class

@@ -32,6 +32,14 @@ Public Class SelectControl
         nextButton.Enabled = True
     End Sub
 
+    Private Sub nextButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        DirectCast(ParentForm, MainWizardForm).NextPage(Me)
+    End Sub
+
+    Private Sub closeButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        ParentForm.Close()
+    End Sub
+
 #End Region
 
 End Class

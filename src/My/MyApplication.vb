@@ -31,6 +31,14 @@ Namespace My
                 Logger.ErrorMailtoAddressList = toList
                 Logger.ErrorMailfromAddress = "app-error@mail.example"
 
+                ' An unknown switch throws here and ends the start as any failure above does.
+                CommandSwitch.SetArgs(e.CommandLine)
+                ' /cm:imp and /cm:exp run one import or export in MainCmdForm; otherwise
+                ' OnCreateMainForm opens the wizard.
+                If CommandSwitch.CtlMode = SharedParameter.KeyImport OrElse CommandSwitch.CtlMode = SharedParameter.KeyExport Then
+                    Me.MainForm = Global.Localinfo.MainCmdForm
+                End If
+
             Catch ex As Exception
                 Logger.WarnOut("[MyApplication][MyApplication_Startup]->Exception", ex)
                 System.Windows.Forms.MessageBox.Show(ex.Message, "起動エラー", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Hand)
