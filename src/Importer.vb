@@ -134,18 +134,21 @@ Public Class Importer
                 Threading.Thread.Sleep(500)
                 Me._worker.ReportProgress(0, "地域情報データを取り込み中です．．．")
 
-                ' ロールバック用のファイルを避難
-                Me.MakeRollbackFiles()
-
                 ' データベース更新
                 Using conn As New OleDb.OleDbConnection(Me.ConnectionString)
                     Dim tran As OleDb.OleDbTransaction = Nothing
                     ' True only while the transaction is open and uncommitted, so the catch rolls
-                    ' back only a live transaction. If Open or BeginTransaction fails, only the
-                    ' file restore runs.
+                    ' back only a live transaction. If the renames, Open or BeginTransaction fail,
+                    ' only the file restore runs.
                     Dim blnHasTran As Boolean = False
 
                     Try
+                        ' ロールバック用のファイルを避難
+                        ' False means cancelled before anything was renamed.
+                        If Me.MakeRollbackFiles() = False Then
+                            Return False
+                        End If
+
                         conn.Open()
                         tran = conn.BeginTransaction
                         blnHasTran = True
@@ -164,16 +167,16 @@ Public Class Importer
                         Next
 
                         ' ファイルのコピー
-                        Me.CopyFiles(xml)
+                        ' False means cancelled before any file was copied.
+                        If Me.CopyFiles(xml) = False Then
+                            tran.Rollback()
+                            Me.RollbackFiles()
+                            Return False
+                        End If
 
                         ' コミット
                         tran.Commit()
-                        ' Cleared straight after Commit so that a failure in CommitFiles does not
-                        ' call Rollback on a committed transaction.
                         blnHasTran = False
-
-                        ' 異常がなければ、コミット対象にする
-                        Me.CommitFiles()
 
                     Catch ex As Exception
                         If blnHasTran = True Then
@@ -187,6 +190,11 @@ Public Class Importer
                         ' The outer catch logs this exception a second time before rethrowing it.
                         Throw ex
                     End Try
+
+                    ' 異常がなければ、コミット対象にする
+                    ' Outside the try: once the rows are committed, a failure here must not
+                    ' restore the old files.
+                    Me.CommitFiles()
 
                     conn.Close()
                 End Using

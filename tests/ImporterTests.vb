@@ -5,12 +5,14 @@ Public Class ImporterTests
 
     ''' <summary>
     ''' Runs Importer.DoProc in the target as the forms' DoWork does, with the source
-    ''' installation's folder as the worker's argument.
+    ''' installation's folder as the worker's argument; the worker is asked to cancel when it
+    ''' reports cancelAt.
     ''' </summary>
-    Private Shared Function Import(ByVal target As TestHost, ByVal source As TestHost) As Boolean
+    Private Shared Function Import(ByVal target As TestHost, ByVal source As TestHost, Optional ByVal cancelAt As String = Nothing) As Boolean
         Using imp As New Importer
             imp.ConnectionString = target.Use()
-            Dim worker As New BackgroundWorker With {.WorkerReportsProgress = True}
+            Dim worker As New BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
+            AddHandler worker.ProgressChanged, Sub(sender, e) If CStr(e.UserState) = cancelAt Then worker.CancelAsync()
             Return imp.DoProc(worker, New DoWorkEventArgs(source.Folder & "\"))
         End Using
     End Function
@@ -82,6 +84,43 @@ Public Class ImporterTests
             Assert.That(target.Files("B_Html/9"), [Is].EqualTo({"1.jpg", "2.jpg", "3.jpg", "4.jpg"}))
             Assert.That(target.ReadFile("B_Html/9/1.jpg"), [Is].EqualTo("old image 1"))
             Assert.That(target.LogRows(), [Is].EqualTo({"地域情報インポート|開始", "地域情報インポート|終了"}))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub DoProc_ChangesNothingWhenCancelledBeforeTheFilesAreSetAside()
+        Using source As New TestHost, target As New TestHost
+            source.AddExampleData()
+            ExporterTests.Export(source)
+            AddTargetData(target)
+
+            Assert.That(Import(target, source, "地域情報データを取り込み中です．．．"), [Is].False)
+
+            Assert.That(AllRows(target), [Is].EqualTo(TargetRows))
+            Assert.That(target.Files("B_Html/9"), [Is].EqualTo({"1.jpg", "2.jpg", "3.jpg", "4.jpg"}))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub DoProc_KeepsTheImportedFilesWhenAnOldFileCannotBeDeletedAfterTheCommit()
+        Using source As New TestHost, target As New TestHost
+            source.AddExampleData()
+            ExporterTests.Export(source)
+            AddTargetData(target)
+            ' A set-aside icon left by an earlier import, locked, so CommitFiles cannot delete it.
+            target.WriteFile("B_Html/option/@@@point9.png", "locked")
+            Dim locked As String = IO.Path.Combine(target.Folder, "B_Html", "option", "@@@point9.png")
+            Diagnostics.Process.Start("chattr", "+i """ & locked & """").WaitForExit()
+            Try
+                Assert.That(Sub() Import(target, source), Throws.Exception)
+            Finally
+                Diagnostics.Process.Start("chattr", "-i """ & locked & """").WaitForExit()
+            End Try
+
+            Assert.That(AllRows(target), [Is].EqualTo({"5|3|1|他分類", "21|0|1|学校", "21|2|2|病院", "3|9|物件9|0", "5|0|A小学校|1", "6|0|B病院|1"}))
+            Assert.That(target.ReadFile("B_Html/9/5.jpg"), [Is].EqualTo("image 1"))
+            Assert.That(target.ReadFile("B_Html/9/6.jpg"), [Is].EqualTo("image 2"))
+            Assert.That(target.ReadFile("B_Html/option/point1.png"), [Is].EqualTo("icon 0"))
         End Using
     End Sub
 
