@@ -120,8 +120,9 @@ Public Class MainCmdForm
                                                               MessageBoxIcon.Question, _
                                                               MessageBoxDefaultButton.Button2)
                     ' Button2 makes No the default, so Enter does not start the import. Declining
-                    ' leaves Environment.ExitCode untouched.
+                    ' ends with exit code 1, as a cancel.
                     If ans = DialogResult.No Then
+                        Environment.ExitCode = 1
                         Me.Close()
                         Exit Sub
                     End If
@@ -129,8 +130,9 @@ Public Class MainCmdForm
                     ' インポートを行うフォルダを取得する.
                     Dim importPath As String = GetImportPath()
                     ' An empty path means the user cancelled or the XML file could not be read.
-                    ' Both close the form without setting the exit code.
+                    ' Both close the form with exit code 1.
                     If importPath = String.Empty Then
+                        Environment.ExitCode = 1
                         Me.Close()
                         Exit Sub
                     End If
@@ -278,8 +280,8 @@ Public Class MainCmdForm
 
         Using imp As New Localinfo.Importer
             Try
-                ' DoProc's Boolean result becomes e.Result. On the Catch path e.Result stays
-                ' Nothing, and CType(Nothing, Boolean) gives False.
+                ' DoProc's Boolean result becomes e.Result. An exception is logged and passed on
+                ' to RunWorkerCompleted as e.Error, which reports it and closes the form.
                 imp.ConnectionString = _connStringBuilder.ConnectionString
 
                 ' インポート処理開始
@@ -287,10 +289,7 @@ Public Class MainCmdForm
 
             Catch ex As Exception
                 RL3.Utilities.Logger.WarnOut("[MainForm][importBackgroundWorker_DoWork]->Exception", ex)
-                MessageBox.Show(ex.Message, "地域情報インポート", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Environment.ExitCode = 1
-                Me.Invoke(New MethodInvoker(AddressOf CloseRequest))
-                Exit Sub
+                Throw ex
             End Try
         End Using
 
@@ -369,10 +368,7 @@ Public Class MainCmdForm
                 e.Result = exp.DoProc(sender, e)
             Catch ex As Exception
                 RL3.Utilities.Logger.WarnOut("[MainForm][exportBackgroundWorker_DoWork]->Exception", ex)
-                MessageBox.Show(ex.Message, "地域情報エクスポート", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Environment.ExitCode = 1
-                Me.Invoke(New MethodInvoker(AddressOf CloseRequest))
-                Exit Sub
+                Throw ex
             End Try
         End Using
 
