@@ -14,7 +14,7 @@ Public Class SharedProcess
             If Not srcfile = String.Empty AndAlso File.Exists(srcfile) AndAlso Not destfile = String.Empty Then
 
                 Dim d As String = Path.GetDirectoryName(destfile)
-                If Not Directory.Exists(d) Then
+                If d <> String.Empty AndAlso Not Directory.Exists(d) Then
                     Directory.CreateDirectory(d)
                 End If
 
@@ -34,7 +34,7 @@ Public Class SharedProcess
             If Not srcfile = String.Empty AndAlso File.Exists(srcfile) AndAlso Not destfile = String.Empty Then
 
                 Dim d As String = Path.GetDirectoryName(destfile)
-                If Not Directory.Exists(d) Then
+                If d <> String.Empty AndAlso Not Directory.Exists(d) Then
                     Directory.CreateDirectory(d)
                 End If
 
@@ -342,9 +342,10 @@ Public Class XmlData : Implements IDisposable
                 ds.Tables.Add(Me.VersionData)
                 ds.Tables.Add(Me.CategoryData)
                 ds.Tables.Add(Me.LocalinfoData)
-                ' The tables are attached to this DataSet, so each must not belong to any other
-                ' DataSet when Write runs, or Add throws.
+                ' The tables are attached to this DataSet only while it writes; they are taken off
+                ' again so that a later Write can add them to a new one.
                 ds.WriteXml(xmlFile, XmlWriteMode.WriteSchema)
+                ds.Tables.Clear()
             End Using
             Return True
         Catch ex As Exception

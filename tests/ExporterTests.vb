@@ -54,4 +54,16 @@ Public Class ExporterTests
         End Using
     End Sub
 
+    <Test>
+    Public Sub XmlData_WritesAgainAfterAWrite()
+        Using host As New TestHost, xml As New XmlData
+            xml.FilePath = host.Folder & "/"
+            xml.CategoryData = New DataTable()
+            xml.LocalinfoData = New DataTable()
+            xml.Write()
+
+            Assert.That(xml.Write(), [Is].True)
+        End Using
+    End Sub
+
 End Class
