@@ -311,29 +311,27 @@ Public Class dreamLog
         Logger.DebugOut("[dreamLog][Write]")
 
         'APPログを書き込む
-        Dim reader As New RL3.Utilities.OleDbConnectionStringBuildHelper
+        Dim connStringBuilder As New RL3.Utilities.OleDbConnectionStringBuildHelper
         Try
             ' Six digits, year then month, formatted with the invariant culture. It replaces
             ' %date% in the database file name, so each month writes to its own database file.
             Dim tableID As String = DateTime.Now.ToString("yyyyMM", DateTimeFormatInfo.InvariantInfo)
             ' Joined without a separator, so the path from GetDreamLogPath must end with one.
-            reader.Database = SharedParameter.GetDreamLogPath() + SharedParameter.DreamLogDatabase.Replace("%date%", tableID)
-            reader.Password = SharedParameter.DreamLogPassword
-            reader.Build()
+            connStringBuilder.Database = SharedParameter.GetDreamLogPath() + SharedParameter.DreamLogDatabase.Replace("%date%", tableID)
+            connStringBuilder.Password = SharedParameter.DreamLogPassword
+            connStringBuilder.Build()
 
             Dim cmd As OleDbCommand = Nothing
-            Dim commandText As String = String.Empty
-            Using cnn As New OleDbConnection(reader.ConnectionString)
+            Using cnn As New OleDbConnection(connStringBuilder.ConnectionString)
                 Try
                     cnn.Open()
                     cmd = cnn.CreateCommand()
                     cmd.CommandType = CommandType.Text
                     ' OleDb binds "?" placeholders by position, not by name. The 13 values
                     ' below must keep the same order as these 13 columns.
-                    commandText = "INSERT INTO LogData ([Date],[User],[Action],[Func01],[Func02],[Func03],[Func04],[Func05],[Func06],[Func07],[Func08],[Func09],[Func10]) " + _
+                    cmd.CommandText = "INSERT INTO LogData ([Date],[User],[Action],[Func01],[Func02],[Func03],[Func04],[Func05],[Func06],[Func07],[Func08],[Func09],[Func10]) " + _
                                                    "VALUES " + _
                                                    " (?,?,?,?,?,?,?,?,?,?,?,?,?)"
-                    cmd.CommandText = commandText
                     ' The date is stored as text in local time. The invariant culture keeps
                     ' the "/" and ":" separators whatever the user's locale.
                     Dim values() As String = { _
@@ -377,7 +375,7 @@ Public Class dreamLog
             Logger.WarnOut("[dreamLog][Write->Catch]", ex)
             Return False
         Finally
-            reader = Nothing
+            connStringBuilder = Nothing
         End Try
     End Function
 
