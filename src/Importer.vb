@@ -330,9 +330,7 @@ Public Class Importer
                 ' The switch flag is written as a literal from an Integer. The other values are
                 ' "?" placeholders, which OLE DB binds by position, so the AddWithValue order must
                 ' match the column list.
-                cmd.CommandText = String.Format("INSERT INTO ランクマスタ (切替フラグ,番号,表示順位,ランク名称) VALUES ({0},?,?,?)", New String(0) {
-                                       SharedParameter.LocalinfoNumber.ToString
-                                       })
+                cmd.CommandText = String.Format("INSERT INTO ランクマスタ (切替フラグ,番号,表示順位,ランク名称) VALUES ({0},?,?,?)", SharedParameter.LocalinfoNumber)
                 cmd.Parameters.AddWithValue("@Number", row.Item("番号"))
                 cmd.Parameters.AddWithValue("@DisplayOrder", row.Item("表示順位"))
                 cmd.Parameters.AddWithValue("@RankName", row.Item("ランク名称").ToString)
@@ -362,7 +360,7 @@ Public Class Importer
                     sql = "INSERT INTO 緯度経度マスタ (物件ID,緯度,経度,GoogleMap公開,名称,コメント,分類ID) VALUES (?,?,?,?,?,?,?)"
                 Else
                     ' V6以上
-                    Dim kokaiStr As Object = "0"
+                    kokaiValue = "0"
                     ' Val("") is 0, so an export with an empty version number is treated as
                     ' version 5 or lower and gets "0".
                     If Val(SharedParameter.VersionNumber) >= 6 AndAlso Val(xml.NumberString) <= 5 Then
@@ -370,11 +368,10 @@ Public Class Importer
                         ' ※V7以上の公開用フラグは、会員公開とは扱いが反対になる（0:公開 1:非公開）
                         '   従い {0} にしておけば、公開してしまう
                     Else
-                        kokaiStr = row.Item("会員公開")
+                        kokaiValue = row.Item("会員公開")
                     End If
 
                     sql = "INSERT INTO 緯度経度マスタ (物件ID,緯度,経度,GoogleMap公開,名称,コメント,分類ID,会員公開) VALUES (?,?,?,?,?,?,?,?)"
-                    kokaiValue = kokaiStr
                 End If
 
                 cmd.CommandText = sql
@@ -580,17 +577,17 @@ Public Class Importer
             'アイコンリストを取り込む
             For Each countRow As DataRow In xml.CategoryData.Rows
 
-                Dim files As String
+                Dim srcPath As String
                 '種別によるアイコン・ファイル取得
                 Dim iconNumber As Integer
                 iconNumber = Val(countRow("番号").ToString) + 1
                 ' Source icons come from the export's ico\ folder under the same point numbering
                 ' as MakeRollbackFiles.
-                files = SharedProcess.FindFile(xml.FilePath + SharedParameter.LocalIconFolder, SharedParameter.IconRegexPattern, "point" & iconNumber.ToString)
-                If files <> String.Empty Then
+                srcPath = SharedProcess.FindFile(xml.FilePath + SharedParameter.LocalIconFolder, SharedParameter.IconRegexPattern, "point" & iconNumber.ToString)
+                If srcPath <> String.Empty Then
                     Dim dstPath As String
-                    dstPath = SharedParameter.GetHtmlOptionPath() & GetFileName(files)
-                    SharedProcess.CopyFile(files, dstPath)
+                    dstPath = SharedParameter.GetHtmlOptionPath() & GetFileName(srcPath)
+                    SharedProcess.CopyFile(srcPath, dstPath)
                     ' The copy is stamped with the import time rather than the source file's time.
                     System.IO.File.SetLastWriteTime(dstPath, DateTime.Now)
                     Me._copiedFiles.Add(dstPath)
@@ -600,14 +597,14 @@ Public Class Importer
             '画像リンク用画像を取り込む
             For Each countRow As DataRow In xml.LocalinfoData.Rows
 
-                Dim files As String
-                files = SharedProcess.FindFile(xml.FilePath + SharedParameter.LocalImageFolder, SharedParameter.ImageRegexPattern, countRow("ID").ToString)
-                If files <> String.Empty Then
+                Dim srcPath As String
+                srcPath = SharedProcess.FindFile(xml.FilePath + SharedParameter.LocalImageFolder, SharedParameter.ImageRegexPattern, countRow("ID").ToString)
+                If srcPath <> String.Empty Then
                     Dim dstPath As String
                     ' Images are renamed to the new key: export ID 12 with NewID 305 becomes
                     ' 305.jpg.
-                    dstPath = SharedParameter.GetHtmlMapPath() & countRow.Item("NewID").ToString & GetExtension(files)
-                    SharedProcess.CopyFile(files, dstPath)
+                    dstPath = SharedParameter.GetHtmlMapPath() & countRow.Item("NewID").ToString & GetExtension(srcPath)
+                    SharedProcess.CopyFile(srcPath, dstPath)
                     System.IO.File.SetLastWriteTime(dstPath, DateTime.Now)
                     Me._copiedFiles.Add(dstPath)
                 End If
