@@ -298,8 +298,6 @@ Public Class MainCmdForm
     Private Sub importBackgroundWorker_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles importBackgroundWorker.ProgressChanged
         RL3.Utilities.Logger.DebugOut("[MainForm][importBackgroundWorker_ProgressChanged]")
 
-        Application.DoEvents()
-
         Me.Label1.Text = CStr(e.UserState)
 
         ' Only exactly 100 fills the bar. Any other percentage shows the marquee, so partial
